@@ -29,7 +29,7 @@ Public Class RevenueParser
                             ' the four-character function code read from 15-18.
                             .AccountNumber = lineOfText.Substring(10, 15)
                             .EstimatedSign = lineOfText.Substring(25, 1)
-                            .Estimated = CDec(lineOfText.Substring(26, 13))
+                            .Estimated = CDec(lineOfText.Substring(25, 13))
                             .ActualSign = lineOfText.Substring(38, 1)
                             .Actual = Decimal.Parse(lineOfText.Substring(38, 13))
                         End With

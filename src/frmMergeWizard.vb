@@ -87,8 +87,8 @@ Public Class frmMergeWizard
         End If
         Select Case SelectedTab
             Case 2
-                tabMergeWizard.TabPages.Add(tpAddFiles)
                 tabMergeWizard.TabPages.Remove(tpChooseType)
+                tabMergeWizard.TabPages.Add(tpAddFiles)
 
                 If rbExpenditure.Checked = True Then
 
@@ -108,8 +108,8 @@ Public Class frmMergeWizard
             Case 3
 
                 btnNext.Text = "Save File and Exit"
-                tabMergeWizard.TabPages.Add(tpResults)
                 tabMergeWizard.TabPages.Remove(tpAddFiles)
+                tabMergeWizard.TabPages.Add(tpResults)
                 If FileType = "Expenditure" Then
                     ExpendParser.SortExpendComparisons()
                     LoadBrowserWithVariablesExpenditure()
@@ -208,8 +208,8 @@ Public Class frmMergeWizard
                 Globals.Paths.MyDocumentsPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments
             End If
             Globals.Paths.DownloadsPath = KnownFolders.GetPath(KnownFolder.Downloads)
-            Globals.Paths.CybelioPath = Globals.Paths.MyDocumentsPath + "\CYBELIO\"
-            Globals.Paths.MergePath = Globals.Paths.MyDocumentsPath + "\CYBELIO\Merge\"
+            Globals.Paths.CybelioPath = IO.Path.Combine(Globals.Paths.MyDocumentsPath, "CYBELIO")
+            Globals.Paths.MergePath = IO.Path.Combine(Globals.Paths.CybelioPath, "Merge")
             If Directory.Exists(Globals.Paths.MergePath) Then
                 Me.Paths.Add(Globals.Paths.MergePath)
             End If
@@ -267,7 +267,7 @@ Public Class frmMergeWizard
 
         Dim clipboardData As IDataObject = Clipboard.GetDataObject()
 
-        If clipboardData.GetDataPresent(DataFormats.FileDrop) Then
+        If clipboardData IsNot Nothing AndAlso clipboardData.GetDataPresent(DataFormats.FileDrop) Then
             Dim PathList As New List(Of String)
             PathList.AddRange(CType(clipboardData.GetData(DataFormats.FileDrop), String()))
 

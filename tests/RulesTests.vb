@@ -1,0 +1,54 @@
+Public Class RulesTests
+    Private Shared Function Parse(ParamArray files As String()()) As ExpenditureParser
+        NewRun()
+        Dim parser As New ExpenditureParser
+        For i = 0 To files.Length - 1
+            parser.GetExpenditures(WriteFile("Exp" & i & ".txt", files(i)))
+        Next
+        Return parser
+    End Function
+
+    Const Line = "20240100011100052100000000000000000 000000000001 000000000001 000000000500"
+
+    <Theory>
+    <InlineData(Line, "The same line was detected on multiple files")>
+    <InlineData("20240200011100052100000000000000000 000000000001 000000000001 000000000500", "a county code")>
+    <InlineData("20250100011100052100000000000000000 000000000001 000000000001 000000000500", "a fiscal year")>
+    <InlineData("20240100021100052100000000000000000 000000000001 000000000001 000000000500", "a district code")>
+    Public Sub ValidationRefusesFilesThatDisagree(otherFileLine As String, message As String)
+        Dim parser = Parse({Line}, {otherFileLine})
+        parser.ValidateExpenditure()
+        Assert.False(frmMergeWizard.Valid)
+        Assert.Contains(message, frmMergeWizard.RejectionMessage)
+    End Sub
+
+    <Fact>
+    Public Sub ValidationRefusesShortAccountNumber()
+        Dim parser = Parse({Line, Line.Replace("0001110", "0001111")})
+        parser.ValidateExpenditure()
+        Assert.True(frmMergeWizard.Valid)
+        parser.ExpendList(0).AccountNumber = "1100052"
+        parser.ValidateExpenditure()
+        Assert.False(frmMergeWizard.Valid)
+        Assert.Contains("an account number", frmMergeWizard.RejectionMessage)
+    End Sub
+
+    <Fact>
+    Public Sub LinesDifferingOnlyInSignStayApart()
+        Dim negative = Line.Replace(" 000000000500", "-000000000200")
+        Dim parser = Parse({Line, negative}, {Line})
+        Using New MessageBoxes("No")
+            parser.SaveExpendFile()
+        End Using
+        Assert.Equal({Line.Replace("0500", "1000").Replace("00001 000000000001", "00002 000000000002"), negative},
+                     File.ReadAllLines(Path.Combine(Globals.Paths.MergePath, "010001.exp")))
+    End Sub
+
+    <Fact>
+    Public Sub LetterInNumberShowsNumberFormatMessage()
+        Using boxes As New MessageBoxes
+            Parse({"20X4" & Line.Substring(4)})
+            Assert.Contains("We expected numbers", boxes.Texts.Single())
+        End Using
+    End Sub
+End Class
