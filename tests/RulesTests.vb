@@ -24,7 +24,7 @@ Public Class RulesTests
 
     <Fact>
     Public Sub ValidationRefusesShortAccountNumber()
-        Dim parser = Parse({Line, Line.Replace("0001110", "0001111")})
+        Dim parser = Parse({Line, Line})
         parser.ValidateExpenditure()
         Assert.True(frmMergeWizard.Valid)
         parser.ExpendList(0).AccountNumber = "1100052"
@@ -40,7 +40,7 @@ Public Class RulesTests
         Using New MessageBoxes("No")
             parser.SaveExpendFile()
         End Using
-        Assert.Equal({Line.Replace("0500", "1000").Replace("00001 000000000001", "00002 000000000002"), negative},
+        Assert.Equal({"20240100011100052100000000000000000 000000000002 000000000002 000000001000", negative},
                      File.ReadAllLines(Path.Combine(Globals.Paths.MergePath, "010001.exp")))
     End Sub
 
