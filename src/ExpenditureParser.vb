@@ -15,6 +15,7 @@ Public Class ExpenditureParser
             ' Only the first line of each file is kept here. ValidateExpenditure uses these lines
             ' to spot the same file selected twice.
             ExpendFirstLines.Add(f.ReadLine)
+            f.Close()
 
             Using sr As New StreamReader(mergeFileName)
                 While sr.Peek >= 0
@@ -48,9 +49,9 @@ Public Class ExpenditureParser
                 End While
             End Using
         Catch ex As Exception
-            ' Only the number-format message ends the program. Any other exception is swallowed,
-            ' and the rows read before it stay in ExpendList.
-            If ex.Message = "Input string was not in a correct format." Then
+            ' A number that does not parse, a line too short for the layout or a read error shows
+            ' the message and ends the program.
+            If TypeOf ex Is FormatException OrElse TypeOf ex Is ArgumentOutOfRangeException OrElse TypeOf ex Is IOException Then
                 MsgBox("There is an issue with one of the files being merged. " &
                        "We expected numbers, and possibly recieved a space or " &
                        "other character. Please start the wizard and try again with " &
@@ -68,20 +69,20 @@ Public Class ExpenditureParser
             Return
         End If
 
-        ' Every entry must share county, fiscal year and district with ExpendList(1). The first
+        ' Every entry must share county, fiscal year and district with ExpendList(0). The first
         ' mismatch sets the message and stops the check.
         For i As Integer = 0 To ExpendList.Count - 1
-            If ExpendList(1).County <> ExpendList(i).County Then
+            If ExpendList(0).County <> ExpendList(i).County Then
                 frmMergeWizard.RejectionMessage = "Please reselect or recreate your expenditure files, a county code in one of the entries does not match the rest of the file."
                 frmMergeWizard.Valid = False
                 Exit Sub
             End If
-            If ExpendList(1).FiscalYear <> ExpendList(i).FiscalYear Then
+            If ExpendList(0).FiscalYear <> ExpendList(i).FiscalYear Then
                 frmMergeWizard.RejectionMessage = "Please reselect or recreate your expenditure files, a fiscal year entry on one  of the lines does not match the rest of the file."
                 frmMergeWizard.Valid = False
                 Exit Sub
             End If
-            If ExpendList(1).District <> ExpendList(i).District Then
+            If ExpendList(0).District <> ExpendList(i).District Then
                 frmMergeWizard.RejectionMessage = "Please reselect or recreate your expenditure files, a district code in one of the entries does not match the rest of the file."
                 frmMergeWizard.Valid = False
                 Exit Sub
@@ -114,15 +115,16 @@ Public Class ExpenditureParser
                 End If
             Next
             ' The last two digits must be taken before the division below overwrites the total.
-            ' For example, 123456 gives "56", then 1234, then "1234.56".
-            FiveDig = Right(frmMergeWizard.Expend5200s, 2)
-            SixDig = Right(frmMergeWizard.Expend5600, 2)
+            ' For example, 123456 gives "56", then 1234, then "1234.56", and 5 gives "05", then "0.05".
+            FiveDig = Right(Format(CLng(frmMergeWizard.Expend5200s), "00"), 2)
+            SixDig = Right(Format(CLng(frmMergeWizard.Expend5600), "00"), 2)
             frmMergeWizard.Expend5200s = CLng(frmMergeWizard.Expend5200s) \ 100
             frmMergeWizard.Expend5600 = CLng(frmMergeWizard.Expend5600) \ 100
             frmMergeWizard.Expend5600 = frmMergeWizard.Expend5600 & "." & SixDig
             frmMergeWizard.Expend5200s = frmMergeWizard.Expend5200s & "." & FiveDig
         Catch ex As Exception
-            If ex.Message = "Input string was not in a correct format." Then
+            ' CDbl wraps the number-format error of a source code that is not a number.
+            If TypeOf ex.InnerException Is FormatException Then
                 MsgBox("There is an issue with one of the files being merged. " &
                        "We expected numbers, and possibly recieved a space or " &
                        "other character. Please start the wizard and try again with " &
@@ -134,7 +136,7 @@ Public Class ExpenditureParser
     Public Sub SaveExpendFile()
         ' The output is named county plus district plus ".exp", so merging the same district again
         ' replaces the earlier file.
-        Dim ExpendMergeFile As String = Path.Combine(Paths.MergePath, ExpendList(1).County & ExpendList(1).District & ".exp")
+        Dim ExpendMergeFile As String = Path.Combine(Paths.MergePath, ExpendList(0).County & ExpendList(0).District & ".exp")
         Dim sw As StreamWriter
         ' Any existing file is deleted first, so opening in append mode still starts from an empty
         ' file.

@@ -12,6 +12,7 @@ Public Class RevenueParser
             ' Only the first line of each file is kept, on a separate reader. ValidateRevenue uses
             ' these lines to spot the same file being merged twice.
             RevenueFirstLines.Add(firstLineStream.ReadLine())
+            firstLineStream.Close()
             Using sr As StreamReader = New StreamReader(mergeFileName)
                 While sr.Peek() >= 0
                     Dim lineByLine As New RevenueClass
@@ -38,9 +39,9 @@ Public Class RevenueParser
                 End While
             End Using
         Catch ex As Exception
-            ' Only a format error with exactly this message text shows the notice and exits. Any
-            ' other exception ends reading this file, and the sub returns normally.
-            If ex.Message = "Input string was not in a correct format." Then
+            ' A number that does not parse, a line too short for the layout or a read error shows
+            ' the notice and exits.
+            If TypeOf ex Is FormatException OrElse TypeOf ex Is ArgumentOutOfRangeException OrElse TypeOf ex Is IOException Then
                 MsgBox("There is an issue with one of the files being merged. We expected numbers, and possibly recieved a space or other character. Please start the wizard and try again with new files.", vbInformation, "Merge Wizard")
                 Application.Exit()
             End If
@@ -57,20 +58,20 @@ Public Class RevenueParser
                 & "The same line was detected on multiple files which may mean you have multiple identical files."
         Else
 
-            ' Each record is checked against the entry at index 1. The first mismatch sets the
+            ' Each record is checked against the entry at index 0. The first mismatch sets the
             ' message, clears Valid and leaves.
             For y = 0 To RevenueList.Count - 1
-                If RevenueList(1).County <> RevenueList(y).County Then
+                If RevenueList(0).County <> RevenueList(y).County Then
                     frmMergeWizard.RejectionMessage = "Please reselect or recreate your revenue files, a county code in one of the entries does not match the rest of the file."
                     frmMergeWizard.Valid = False
                     Exit Sub
                 End If
-                If RevenueList(1).FiscalYear <> RevenueList(y).FiscalYear Then
+                If RevenueList(0).FiscalYear <> RevenueList(y).FiscalYear Then
                     frmMergeWizard.RejectionMessage = "Please reselect or recreate your revenue files, a fiscal year entryon one of the lines does not match the rest of the file."
                     frmMergeWizard.Valid = False
                     Exit Sub
                 End If
-                If RevenueList(1).District <> RevenueList(y).District Then
+                If RevenueList(0).District <> RevenueList(y).District Then
                     frmMergeWizard.RejectionMessage = "Please reselect or recreate your revenue files, a district code in oneof the entries does not match the rest of the file."
                     frmMergeWizard.Valid = False
                     Exit Sub
@@ -101,9 +102,9 @@ Public Class RevenueParser
                 End If
             Next
             ' The totals are treated as whole hundredths. For example, "123456" gives cents "56"
-            ' and 123456 \ 100 = 1234, which becomes "1234.56".
-            Int5120HundredthDecimals = Right(frmMergeWizard.Revenue5120s, 2)                          'Strip out the decimals to continue as numbers and reattach them later.
-            Int5600HundredthDecimals = Right(frmMergeWizard.Revenue5600, 2)                          'Strip out the decimals to continue as numbers and reattach them later.
+            ' and 123456 \ 100 = 1234, which becomes "1234.56". "5" gives cents "05" and "0.05".
+            Int5120HundredthDecimals = Right(Format(CLng(frmMergeWizard.Revenue5120s), "00"), 2)                          'Strip out the decimals to continue as numbers and reattach them later.
+            Int5600HundredthDecimals = Right(Format(CLng(frmMergeWizard.Revenue5600), "00"), 2)                          'Strip out the decimals to continue as numbers and reattach them later.
 
             frmMergeWizard.Revenue5120s = CStr(CLng(frmMergeWizard.Revenue5120s) \ 100)
             frmMergeWizard.Revenue5600 = CStr(CLng(frmMergeWizard.Revenue5600) \ 100)
@@ -111,7 +112,7 @@ Public Class RevenueParser
             frmMergeWizard.Revenue5120s = frmMergeWizard.Revenue5120s & "." & Int5120HundredthDecimals
             frmMergeWizard.Revenue5600 = frmMergeWizard.Revenue5600 & "." & Int5600HundredthDecimals
         Catch ex As Exception
-            If ex.InnerException.Message = "Input string was not in a correct format." Then
+            If TypeOf ex.InnerException Is FormatException Then
                 MsgBox("There is an issue with one of the files being merged. We expected numbers, and possibly recieved a space or other character. Please start the wizard and try again with new files.", vbInformation, "Merge Wizard")
                 Application.Exit()
             End If
@@ -126,7 +127,7 @@ Public Class RevenueParser
 
         ' The output is named county plus district plus ".rev" in the merge folder. Any existing
         ' file with that name is deleted first, so a rerun replaces it.
-        Dim RevenueFileName As String = Path.Combine(Globals.Paths.MergePath, RevenueList(1).County & RevenueList(1).District & ".rev")
+        Dim RevenueFileName As String = Path.Combine(Globals.Paths.MergePath, RevenueList(0).County & RevenueList(0).District & ".rev")
 
         If My.Computer.FileSystem.FileExists(RevenueFileName) = True Then
             My.Computer.FileSystem.DeleteFile(RevenueFileName)

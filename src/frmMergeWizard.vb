@@ -476,9 +476,10 @@ Public Class frmMergeWizard
         'used to reference checked item in checkedlistbox
         For i As Integer = 0 To MergeCollection.Count - 1
             For e As Integer = 0 To clbMergeFiles.CheckedItems.Count - 1
-                ' A checked line is matched to a file by its lowercased name anywhere in the
-                ' display text. The folder plays no part in the match.
-                If LCase(clbMergeFiles.CheckedItems(e).contains(LCase(MergeCollection(i).FileName))) Then
+                ' A checked line is matched to a file by its lowercased name and its listed date
+                ' in the display text. The folder plays no part in the match.
+                If LCase(clbMergeFiles.CheckedItems(e).contains(LCase(MergeCollection(i).FileName))) AndAlso
+                    clbMergeFiles.CheckedItems(e).contains(String.Format("{0:MMM dd,yyyy hh:mm tt}", MergeCollection(i).FileDate)) Then
                     MergeCollection(i).Selected = True
                 End If
             Next
@@ -555,16 +556,21 @@ Public Class frmMergeWizard
             Else
                 reg = regCurrentUser.OpenSubKey(SubKey, True)
 
-                ' Previous values are saved before blanking so RevertRegSettings can put them
-                ' back.
-                IEFooterPrevious = CStr(reg.GetValue("footer", ""))
-                IEHeaderPrevious = CStr(reg.GetValue("header", ""))
-                ' Set before the writes, so the restore still runs on close if a SetValue call
-                ' fails.
-                IsRegistryModified = True
+                ' Without a page-setup key there is nothing to blank or restore.
+                If reg IsNot Nothing Then
+                    ' Previous values are saved before the first blanking so RevertRegSettings can
+                    ' put them back. A later print would only save the blanked values.
+                    If IsRegistryModified = False Then
+                        IEFooterPrevious = CStr(reg.GetValue("footer", ""))
+                        IEHeaderPrevious = CStr(reg.GetValue("header", ""))
+                    End If
+                    ' Set before the writes, so the restore still runs on close if a SetValue call
+                    ' fails.
+                    IsRegistryModified = True
 
-                reg.SetValue("footer", "")
-                reg.SetValue("header", "")
+                    reg.SetValue("footer", "")
+                    reg.SetValue("header", "")
+                End If
 
                 If regCurrentUser IsNot Nothing Then
                     regCurrentUser.Close()

@@ -44,11 +44,18 @@ Public Class RulesTests
                      File.ReadAllLines(Path.Combine(Globals.Paths.MergePath, "010001.exp")))
     End Sub
 
-    <Fact>
-    Public Sub LetterInNumberShowsNumberFormatMessage()
-        Using boxes As New MessageBoxes
-            Parse({"20X4" & Line.Substring(4)})
-            Assert.Contains("We expected numbers", boxes.Texts.Single())
+    <Theory>
+    <InlineData("Expenditure", "Exp", "20X40100011100052100000000000000000 000000000001 000000000001 000000000500")>
+    <InlineData("Expenditure", "Exp", "20240100011100052100000000000000000 000000000001 000000000001 00000000050")>
+    <InlineData("Expenditure", "Exp", "202401000111000520A0000000000000000 000000000001 000000000001 000000000500")>
+    <InlineData("Revenue", "Rev", "2024010001110005120000000 000000000001 00000000001")>
+    Public Sub LineThatDoesNotParseShowsNumberMessage(type As String, prefix As String, badLine As String)
+        Using form = Start(), boxes As New MessageBoxes
+            WriteFile(prefix & "1.txt", badLine)
+            WriteFile(prefix & "2.txt", "")
+            ChooseType(form, type)
+            MergeFiles(form, LCase(prefix) & "1.txt", LCase(prefix) & "2.txt")
+            Assert.Contains("We expected numbers", boxes.Texts.First())
         End Using
     End Sub
 End Class

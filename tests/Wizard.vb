@@ -53,6 +53,14 @@ Friend Module Wizard
     End Sub
 
     ''' <summary>
+    ''' Releases the mouse on the file list, which adds the files copied to the clipboard.
+    ''' </summary>
+    Sub ClickList(form As frmMergeWizard)
+        Dim mouseUp = GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        mouseUp.Invoke(form.clbMergeFiles, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    End Sub
+
+    ''' <summary>
     ''' Checks the listed files with these names, one click each, and clicks Next.
     ''' </summary>
     Sub MergeFiles(form As frmMergeWizard, ParamArray names As String())

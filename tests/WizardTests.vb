@@ -29,19 +29,17 @@ Public Class WizardTests
         Using form = Start()
             ChooseType(form, "Expenditure")
             form.btnClear.PerformClick()
-            Dim mouseUp = GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            Dim clickList = Sub() mouseUp.Invoke(form.clbMergeFiles, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
             Clipboard.Clear()
-            clickList()
+            ClickList(form)
             Dim dropped = WriteFile("expDropped.txt", "x")
             Clipboard.SetDataObject(New DataObject(DataFormats.FileDrop, {dropped}))
-            clickList()
+            ClickList(form)
             Assert.Equal({"expdropped.txt"}, ListedNames(form))
 
             Using boxes As New MessageBoxes
                 For Each refused In {WriteFile("revOther.txt", "x"), dropped}
                     Clipboard.SetDataObject(New DataObject(DataFormats.FileDrop, {refused}))
-                    clickList()
+                    ClickList(form)
                 Next
                 Assert.Equal({"This file is not an Expenditure file.", "You cannot add an item that is already in the list."}, boxes.Texts)
             End Using
