@@ -155,7 +155,7 @@ Public Class frmMergeWizard
 
         End If
     End Sub
-    Private Sub BTnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click
+    Private Sub btnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click
 
         PrintDialog1.Document = PrintDocument1
         PrintDialog1.PrinterSettings = PrintDocument1.PrinterSettings
@@ -182,7 +182,7 @@ Public Class frmMergeWizard
         LoadAddFiles()
     End Sub
 
-    Private Sub FRmMergeWizard_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmMergeWizard_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim SubKey As String
         Dim RegObj As New Process
 
@@ -227,7 +227,7 @@ Public Class frmMergeWizard
         End Try
     End Sub
 
-    Private Sub CLbMergeFiles_SelectedIndexChanged(sender As Object, e As EventArgs) Handles clbMergeFiles.SelectedIndexChanged
+    Private Sub clbMergeFiles_SelectedIndexChanged(sender As Object, e As EventArgs) Handles clbMergeFiles.SelectedIndexChanged
         ' At least two files must be checked before Next is enabled.
         If clbMergeFiles.CheckedItems.Count > 1 Then
             btnNext.Enabled = True
@@ -240,12 +240,12 @@ Public Class frmMergeWizard
         checkClipBoardFiles()
     End Sub
 
-    Private Sub CLbmergefiles_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles clbMergeFiles.DragDrop, tpAddFiles.DragDrop, Me.DragDrop
+    Private Sub clbMergeFiles_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles clbMergeFiles.DragDrop, tpAddFiles.DragDrop, Me.DragDrop
         Dim PathList As New List(Of String)
         PathList.AddRange(DirectCast(e.Data.GetData(DataFormats.FileDrop, True), String()))
         populateList(PathList)
     End Sub
-    Private Sub CLbmergefiles_dragenter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles clbMergeFiles.DragEnter, tpAddFiles.DragEnter, Me.DragEnter
+    Private Sub clbMergeFiles_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles clbMergeFiles.DragEnter, tpAddFiles.DragEnter, Me.DragEnter
         If e.Data.GetDataPresent(DataFormats.FileDrop) Then
             ' Only file drops are accepted. Other data shows the no-drop cursor and never reaches
             ' DragDrop.
@@ -254,13 +254,13 @@ Public Class frmMergeWizard
             e.Effect = DragDropEffects.None
         End If
     End Sub
-    Private Sub FRmMergeWizard_unload(sender As Object, e As EventArgs) Handles Me.FormClosed
+    Private Sub frmMergeWizard_FormClosed(sender As Object, e As EventArgs) Handles Me.FormClosed
         RevertRegSettings()
     End Sub
-    Private Sub RBExpenditure_CheckedChanged(sender As Object, e As EventArgs) Handles rbExpenditure.CheckedChanged
+    Private Sub rbExpenditure_CheckedChanged(sender As Object, e As EventArgs) Handles rbExpenditure.CheckedChanged
         btnNext.Enabled = True
     End Sub
-    Private Sub RBRevenue_CheckedChanged(sender As Object, e As EventArgs) Handles rbRevenue.CheckedChanged
+    Private Sub rbRevenue_CheckedChanged(sender As Object, e As EventArgs) Handles rbRevenue.CheckedChanged
         btnNext.Enabled = True
     End Sub
     Private Sub checkClipBoardFiles()
