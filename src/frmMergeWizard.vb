@@ -183,12 +183,7 @@ Public Class frmMergeWizard
     End Sub
 
     Private Sub frmMergeWizard_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim SubKey As String
-        Dim RegObj As New Process
-
-        ' SubKey and RegObj are not used after this point.
         MyApp = "CYBELIO OCAS Wizard.exe"
-        SubKey = "VB and VBA Program Settings\CYBELIO\Merge"
         ' Paths must be filled before CreateMergeDirectory, which reads Globals.Paths.MergePath.
         AddPathsToList()
         ' Only the first step remains visible. NextButton_Click adds each later page back when its
