@@ -142,13 +142,13 @@ Public Class frmMergeWizard
     End Sub
     Private Sub btnAddFiles_Click(sender As Object, e As EventArgs) Handles btnAddFiles.Click
         Dim PathList As New List(Of String)
-        Dim x As New OpenFileDialog With {
+        Dim fileDialog As New OpenFileDialog With {
             .Title = "Select multiple files",
             .Multiselect = True
         }
 
-        If x.ShowDialog() = DialogResult.OK Then
-            PathList.AddRange(x.FileNames.Select(Function(f) IO.Path.GetFullPath(f)))
+        If fileDialog.ShowDialog() = DialogResult.OK Then
+            PathList.AddRange(fileDialog.FileNames.Select(Function(f) IO.Path.GetFullPath(f)))
 
 
             populateList(PathList)
@@ -274,29 +274,29 @@ Public Class frmMergeWizard
         End If
     End Sub
     Private Sub populateList(ByVal listPaths As List(Of String))
-        For Each pathFiles In listPaths
+        For Each filePath In listPaths
             Try
                 ' Nothing is added until a file type has been chosen in step 1.
                 If FileType = "Expenditure" Then
-                    Dim newX As New FileClass
-                    With newX
-                        .FileDate = IO.File.GetLastWriteTime(pathFiles)
-                        .FileName = IO.Path.GetFileName(pathFiles)
-                        .FolderPath = IO.Path.GetDirectoryName(pathFiles)
+                    Dim NewFile As New FileClass
+                    With NewFile
+                        .FileDate = IO.File.GetLastWriteTime(filePath)
+                        .FileName = IO.Path.GetFileName(filePath)
+                        .FolderPath = IO.Path.GetDirectoryName(filePath)
                         .Selected = False
                     End With
 
-                    Dim FileDate1 As String = String.Format("{0:MMM dd,yyyy hh:mm tt}", newX.FileDate)
-                    Dim FileDate2 As String = LCase(newX.FileName).PadRight(25)
-                    Dim FileDate3 As String = CStr(FileDate1).PadLeft(25)
+                    Dim ListedDate As String = String.Format("{0:MMM dd,yyyy hh:mm tt}", NewFile.FileDate)
+                    Dim PaddedName As String = LCase(NewFile.FileName).PadRight(25)
+                    Dim PaddedDate As String = ListedDate.PadLeft(25)
                     ' Pads the date column to a fixed width. A 20-character date gives 25
                     ' characters plus 15 spaces, so the file name starts at column 40.
-                    Dim FileDate4 As Integer = 35 - (Len(FileDate1))
-                    Dim FileNameAndDate As String = CStr(FileDate3 & Space(FileDate4) & FileDate2)
+                    Dim DateGap As Integer = 35 - (Len(ListedDate))
+                    Dim FileNameAndDate As String = PaddedDate & Space(DateGap) & PaddedName
 
                     ' The file name must begin with "exp" in any case. A name shorter than three
                     ' characters throws in Substring, and the Catch skips it.
-                    If LCase(newX.FileName).Substring(0, 3) <> "exp" Then
+                    If LCase(NewFile.FileName).Substring(0, 3) <> "exp" Then
                         MsgBox("This file is not an Expenditure file.")
                         Exit Sub
                     End If
@@ -311,27 +311,27 @@ Public Class frmMergeWizard
                             Exit Sub
                         End If
                     Next
-                    MergeCollection.Add(newX)
+                    MergeCollection.Add(NewFile)
                     clbMergeFiles.Items.Add(FileNameAndDate)
 
                 End If
 
 
                 If FileType = "Revenue" Then
-                    Dim newX As New FileClass
-                    With newX
-                        .FileDate = IO.File.GetLastWriteTime(pathFiles)
-                        .FileName = IO.Path.GetFileName(pathFiles)
-                        .FolderPath = IO.Path.GetDirectoryName(pathFiles)
+                    Dim NewFile As New FileClass
+                    With NewFile
+                        .FileDate = IO.File.GetLastWriteTime(filePath)
+                        .FileName = IO.Path.GetFileName(filePath)
+                        .FolderPath = IO.Path.GetDirectoryName(filePath)
                         .Selected = False
                     End With
 
-                    Dim FileDate1 As String = String.Format("{0:MMM dd,yyyy hh:mm tt}", newX.FileDate)
-                    Dim FileDate2 As String = LCase(newX.FileName).PadRight(25)
-                    Dim FileDate3 As String = CStr(FileDate1).PadLeft(25)
-                    Dim FileDate4 As Integer = 35 - (Len(FileDate1))
-                    Dim FileNameAndDate As String = CStr(FileDate3 & Space(FileDate4) & FileDate2)
-                    If LCase(newX.FileName).Substring(0, 3) <> "rev" Then
+                    Dim ListedDate As String = String.Format("{0:MMM dd,yyyy hh:mm tt}", NewFile.FileDate)
+                    Dim PaddedName As String = LCase(NewFile.FileName).PadRight(25)
+                    Dim PaddedDate As String = ListedDate.PadLeft(25)
+                    Dim DateGap As Integer = 35 - (Len(ListedDate))
+                    Dim FileNameAndDate As String = PaddedDate & Space(DateGap) & PaddedName
+                    If LCase(NewFile.FileName).Substring(0, 3) <> "rev" Then
                         MsgBox("This file is not a Revenue file.")
                         Exit Sub
                     End If
@@ -345,7 +345,7 @@ Public Class frmMergeWizard
                         End If
                     Next
 
-                    MergeCollection.Add(newX)
+                    MergeCollection.Add(NewFile)
                     clbMergeFiles.Items.Add(FileNameAndDate)
                 End If
 
@@ -360,8 +360,8 @@ Public Class frmMergeWizard
         Dim MyFileNames As String()
         Dim FilePath As String
         Dim FileDate As Date
-        Dim BandC As Boolean
-        Dim FolderName As Object
+        Dim AlreadyListed As Boolean
+        Dim ListedDate As String
         Dim FileName As String
         Dim MyFilesToAdd As New List(Of String)
 
@@ -407,26 +407,26 @@ Public Class frmMergeWizard
         Next 'Fills the listbox
         For i As Integer = 0 To MergeCollection.Count - 1
 
-            BandC = False
+            AlreadyListed = False
             FileDate = MergeCollection(i).FileDate
-            FolderName = String.Format("{0:MMM dd,yyyy hh:mm tt}", FileDate)
+            ListedDate = String.Format("{0:MMM dd,yyyy hh:mm tt}", FileDate)
 
             FileName = MergeCollection(i).FileName
             MergeCollection(i).Selected = False
             FileName = LCase(FileName)
 
-            Dim FileDate2 As String = FileName.PadRight(25)
-            Dim FileDate3 As String = CStr(FolderName.PadLeft(25, " "c))
-            Dim FileDate4 As Integer = 35 - (Len(FolderName))
-            Dim FileNameAndDate As String = CStr(FileDate3 & Space(FileDate4) & FileDate2)
+            Dim PaddedName As String = FileName.PadRight(25)
+            Dim PaddedDate As String = ListedDate.PadLeft(25, " "c)
+            Dim DateGap As Integer = 35 - (Len(ListedDate))
+            Dim FileNameAndDate As String = PaddedDate & Space(DateGap) & PaddedName
 
             For x As Integer = 0 To clbMergeFiles.Items.Count - 1
                 If clbMergeFiles.Items(x) = FileNameAndDate Then
 
-                    BandC = True
+                    AlreadyListed = True
                 End If
             Next
-            If BandC = False Then
+            If AlreadyListed = False Then
 
                 clbMergeFiles.Items.Add(FileNameAndDate)
             Else
@@ -464,23 +464,19 @@ Public Class frmMergeWizard
     End Function
     Private Sub GetCheckedValues()
 
-        Dim z As Integer
-        z = 0
-
-
         'used to reference checked item in checkedlistbox
         For i As Integer = 0 To MergeCollection.Count - 1
             For e As Integer = 0 To clbMergeFiles.CheckedItems.Count - 1
                 ' A checked line is matched to a file by its lowercased name and its listed date
                 ' in the display text. The folder plays no part in the match.
-                If LCase(clbMergeFiles.CheckedItems(e).contains(LCase(MergeCollection(i).FileName))) AndAlso
+                If clbMergeFiles.CheckedItems(e).contains(LCase(MergeCollection(i).FileName)) AndAlso
                     clbMergeFiles.CheckedItems(e).contains(String.Format("{0:MMM dd,yyyy hh:mm tt}", MergeCollection(i).FileDate)) Then
                     MergeCollection(i).Selected = True
                 End If
             Next
         Next
         ' Runs backwards so RemoveAt does not shift indexes that are still to be visited.
-        For z = MergeCollection.Count - 1 To 0 Step -1
+        For z As Integer = MergeCollection.Count - 1 To 0 Step -1
             If MergeCollection(z).Duplicate = True Or MergeCollection(z).Selected = False Then
                 MergeCollection.RemoveAt(z)
             End If
