@@ -8,7 +8,7 @@ Public Class ExpenditureParser
     Public Property ExpendList As New List(Of ExpenditureClass)
     Public Property ExpendFirstLines As New List(Of String)
     Public Sub GetExpenditures(ByVal mergeFileName As String)
-        Dim FirstLine As String = ""
+        Dim LineOfText As String = ""
         Dim f As New StreamReader(mergeFileName)
 
         Try
@@ -20,29 +20,29 @@ Public Class ExpenditureParser
             Using sr As New StreamReader(mergeFileName)
                 While sr.Peek >= 0
                     Dim Expenditure As New ExpenditureClass
-                    FirstLine = sr.ReadLine
+                    LineOfText = sr.ReadLine
                     ' Blank lines are skipped and never reach ExpendList.
-                    If FirstLine <> "" Then
+                    If LineOfText <> "" Then
                         With Expenditure
                             ' Layout: year 0-3, county 4-5, district 6-9, account 10-34, then
                             ' three 13-character amounts at 35, 48 and 61. A line must be at least
                             ' 74 characters long.
-                            .FiscalYear = Integer.Parse(FirstLine.Substring(0, 4))
-                            .County = FirstLine.Substring(4, 2)
-                            .District = FirstLine.Substring(6, 4)
-                            .AccountNumber = FirstLine.Substring(10, 25)
-                            .AppropriatedSign = FirstLine.Substring(35, 1)
+                            .FiscalYear = Integer.Parse(LineOfText.Substring(0, 4))
+                            .County = LineOfText.Substring(4, 2)
+                            .District = LineOfText.Substring(6, 4)
+                            .AccountNumber = LineOfText.Substring(10, 25)
+                            .AppropriatedSign = LineOfText.Substring(35, 1)
                             ' This slice starts on the sign column, so the 13 characters are the
                             ' sign plus 12 digits. A leading "-" or a leading blank still parses.
                             ' For example, "-000000012345" gives -12345.
-                            .Appropriated = CDec(FirstLine.Substring(35, 13))
+                            .Appropriated = CDec(LineOfText.Substring(35, 13))
                             ' This is not a separate column. It is characters 5 to 8 of the
                             ' 25-character account number read above.
-                            .OCASsource = FirstLine.Substring(15, 4)
-                            .EncumberedSign = FirstLine.Substring(48, 1)
-                            .Encumbered = Decimal.Parse(FirstLine.Substring(48, 13))
-                            .ExpendedSign = FirstLine.Substring(61, 1)
-                            .Expended = Decimal.Parse(FirstLine.Substring(61, 13))
+                            .OCASsource = LineOfText.Substring(15, 4)
+                            .EncumberedSign = LineOfText.Substring(48, 1)
+                            .Encumbered = Decimal.Parse(LineOfText.Substring(48, 13))
+                            .ExpendedSign = LineOfText.Substring(61, 1)
+                            .Expended = Decimal.Parse(LineOfText.Substring(61, 13))
                         End With
                         ExpendList.Add(Expenditure)
                     End If
@@ -63,8 +63,8 @@ Public Class ExpenditureParser
     Public Sub ValidateExpenditure()
         ' A line that appears as the first line of more than one file means the same file was
         ' selected more than once.
-        Dim gJustOnceExpend As List(Of String) = ExpendFirstLines.Distinct.ToList
-        If ExpendFirstLines.Count <> gJustOnceExpend.Count Then
+        Dim DistinctFirstLines As List(Of String) = ExpendFirstLines.Distinct.ToList
+        If ExpendFirstLines.Count <> DistinctFirstLines.Count Then
             frmMergeWizard.RejectionMessage = "Please check your files." & vbNewLine & vbNewLine & "The same line was detected on multiple files which may mean you have multiple identical files."
             Return
         End If
@@ -98,8 +98,8 @@ Public Class ExpenditureParser
         frmMergeWizard.Valid = True
     End Sub
     Public Sub SortExpendComparisons()
-        Dim FiveDig As String
-        Dim SixDig As String
+        Dim Cents5200s As String
+        Dim Cents5600 As String
         Try
             For i As Integer = 0 To ExpendList.Count - 1
                 ' Codes 5200 through 5299 go into one total, and code 5600 alone goes into the
@@ -116,12 +116,12 @@ Public Class ExpenditureParser
             Next
             ' The last two digits must be taken before the division below overwrites the total.
             ' For example, 123456 gives "56", then 1234, then "1234.56", and 5 gives "05", then "0.05".
-            FiveDig = Right(Format(CLng(frmMergeWizard.Expend5200s), "00"), 2)
-            SixDig = Right(Format(CLng(frmMergeWizard.Expend5600), "00"), 2)
+            Cents5200s = Right(Format(CLng(frmMergeWizard.Expend5200s), "00"), 2)
+            Cents5600 = Right(Format(CLng(frmMergeWizard.Expend5600), "00"), 2)
             frmMergeWizard.Expend5200s = CLng(frmMergeWizard.Expend5200s) \ 100
             frmMergeWizard.Expend5600 = CLng(frmMergeWizard.Expend5600) \ 100
-            frmMergeWizard.Expend5600 = frmMergeWizard.Expend5600 & "." & SixDig
-            frmMergeWizard.Expend5200s = frmMergeWizard.Expend5200s & "." & FiveDig
+            frmMergeWizard.Expend5600 = frmMergeWizard.Expend5600 & "." & Cents5600
+            frmMergeWizard.Expend5200s = frmMergeWizard.Expend5200s & "." & Cents5200s
         Catch ex As Exception
             ' CDbl wraps the number-format error of a source code that is not a number.
             If TypeOf ex.InnerException Is FormatException Then

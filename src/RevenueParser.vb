@@ -15,11 +15,11 @@ Public Class RevenueParser
             firstLineStream.Close()
             Using sr As StreamReader = New StreamReader(mergeFileName)
                 While sr.Peek() >= 0
-                    Dim lineByLine As New RevenueClass
+                    Dim revenue As New RevenueClass
                     lineOfText = sr.ReadLine()
                     ' Blank lines are skipped, so they never become records.
                     If lineOfText <> "" Then
-                        With lineByLine
+                        With revenue
                             ' Fixed layout: year in columns 0-3, county in 4-5, district in 6-9.
                             ' Integer.Parse throws a format error on spaces or letters here.
                             .FiscalYear = Integer.Parse(lineOfText.Substring(0, 4))
@@ -34,7 +34,7 @@ Public Class RevenueParser
                             .ActualSign = lineOfText.Substring(38, 1)
                             .Actual = Decimal.Parse(lineOfText.Substring(38, 13))
                         End With
-                        RevenueList.Add(lineByLine)
+                        RevenueList.Add(revenue)
                     End If
                 End While
             End Using
@@ -122,7 +122,7 @@ Public Class RevenueParser
 
 
     Sub SaveRevenueFile()
-        Dim EstimatedPadded As String
+        Dim PaddedAmount As String
         Dim RevenueTextFile As StreamWriter
 
         ' The output is named county plus district plus ".rev" in the merge folder. Any existing
@@ -148,8 +148,8 @@ Public Class RevenueParser
                             .EstimatedSign = x.EstimatedSign,
                             .ActualSign = x.ActualSign,
                             .FiscalYear = x.FiscalYear,
-                            .Estimated = g.Sum(Function(exp) exp.Estimated),
-                            .Actual = g.Sum(Function(exp) exp.Actual)}
+                            .Estimated = g.Sum(Function(rev) rev.Estimated),
+                            .Actual = g.Sum(Function(rev) rev.Actual)}
 
         For Each revenueline In grouping
 
@@ -165,51 +165,51 @@ Public Class RevenueParser
             End If
 
             If Len(revenueline.Estimated) < 12 Then
-                EstimatedPadded = revenueline.Estimated
+                PaddedAmount = revenueline.Estimated
                 If revenueline.Estimated < 0 Then
                     ' The sign is removed so PadLeft fills with zeros, for example -450 becomes
                     ' "000000000450", and the sign character is written before it.
-                    EstimatedPadded = revenueline.Estimated * (-1)          'remove sign to pad field with zeros
+                    PaddedAmount = revenueline.Estimated * (-1)          'remove sign to pad field with zeros
                     RevenueTextFile.Write("{0}", revenueline.EstimatedSign)
                     ' The column after the estimate likewise holds the actual's sign character
                     ' when actual is negative, or a space otherwise.
                     If revenueline.Actual < 0 Then
-                        RevenueTextFile.Write("{0}", EstimatedPadded.PadLeft(12, "0"))
+                        RevenueTextFile.Write("{0}", PaddedAmount.PadLeft(12, "0"c))
                     Else
-                        RevenueTextFile.Write("{0} ", EstimatedPadded.PadLeft(12, "0"))
+                        RevenueTextFile.Write("{0} ", PaddedAmount.PadLeft(12, "0"c))
                     End If
                 Else
                     If revenueline.Actual < 0 Then
-                        RevenueTextFile.Write("{0}", EstimatedPadded.PadLeft(12, "0"))
+                        RevenueTextFile.Write("{0}", PaddedAmount.PadLeft(12, "0"c))
                     Else
-                        RevenueTextFile.Write("{0} ", EstimatedPadded.PadLeft(12, "0"))
+                        RevenueTextFile.Write("{0} ", PaddedAmount.PadLeft(12, "0"c))
                     End If
                 End If
-                EstimatedPadded = ""
+                PaddedAmount = ""
             Else
                 RevenueTextFile.Write("{0} ", revenueline.Estimated)    'don't yet know why this one takes a space AND if it should pad with zeros.
             End If
 
             If Len(revenueline.Actual) < 12 Then
-                EstimatedPadded = revenueline.Actual
+                PaddedAmount = revenueline.Actual
                 If revenueline.Actual < 0 Then
-                    EstimatedPadded = revenueline.Actual * (-1)
+                    PaddedAmount = revenueline.Actual * (-1)
                     RevenueTextFile.Write("{0}", revenueline.ActualSign)
-                    RevenueTextFile.WriteLine("{0}", EstimatedPadded.PadLeft(12, "0"))
+                    RevenueTextFile.WriteLine("{0}", PaddedAmount.PadLeft(12, "0"c))
                 Else
-                    RevenueTextFile.WriteLine("{0}", EstimatedPadded.PadLeft(12, "0"))
+                    RevenueTextFile.WriteLine("{0}", PaddedAmount.PadLeft(12, "0"c))
                 End If
-                EstimatedPadded = ""
+                PaddedAmount = ""
             Else
                 RevenueTextFile.WriteLine("{0}", revenueline.Actual)
             End If
         Next
         RevenueTextFile.Close()
 
-        Dim message As MsgBoxResult
-        message = MsgBox("Your Revenue File is saved at" & vbCrLf & RevenueFileName & vbCrLf & vbCrLf & "Would you like to Merge any more files?", vbYesNo, "CYBELIO Merge Wizard")
+        Dim reply As MsgBoxResult
+        reply = MsgBox("Your Revenue File is saved at" & vbCrLf & RevenueFileName & vbCrLf & vbCrLf & "Would you like to Merge any more files?", vbYesNo, "CYBELIO Merge Wizard")
         ' Yes restarts the wizard to merge another set of files. No closes the application.
-        If message = MsgBoxResult.Yes Then
+        If reply = MsgBoxResult.Yes Then
             Application.Restart()
         Else
             Application.Exit()
