@@ -14,6 +14,6 @@ Public Class ExpenditureClass
     Public Property Encumbered As Decimal
     Public Property ExpendedSign As String
     Public Property Expended As Decimal
-    Public Property OCASsource As String
+    Public Property OCASFunction As String
 
 End Class

@@ -2,7 +2,7 @@ Imports System.IO
 
 ''' <summary>
 ''' Reads fixed-width expenditure lines from one or more files into ExpendList, checks they agree,
-''' totals selected source codes and writes the merged file.
+''' totals selected function codes and writes the merged file.
 ''' </summary>
 Public Class ExpenditureParser
     Public Property ExpendList As New List(Of ExpenditureClass)
@@ -38,7 +38,7 @@ Public Class ExpenditureParser
                             .Appropriated = CDec(LineOfText.Substring(35, 13))
                             ' This is not a separate column. It is characters 5 to 8 of the
                             ' 25-character account number read above.
-                            .OCASsource = LineOfText.Substring(15, 4)
+                            .OCASFunction = LineOfText.Substring(15, 4)
                             .EncumberedSign = LineOfText.Substring(48, 1)
                             .Encumbered = Decimal.Parse(LineOfText.Substring(48, 13))
                             .ExpendedSign = LineOfText.Substring(61, 1)
@@ -104,13 +104,13 @@ Public Class ExpenditureParser
             For i As Integer = 0 To ExpendList.Count - 1
                 ' Codes 5200 through 5299 go into one total, and code 5600 alone goes into the
                 ' other.
-                If CDbl(ExpendList(i).OCASsource) >= 5200 AndAlso
-                    CDbl(ExpendList(i).OCASsource) < 5300 Then
+                If CDbl(ExpendList(i).OCASFunction) >= 5200 AndAlso
+                    CDbl(ExpendList(i).OCASFunction) < 5300 Then
                     ' This adds onto the form's running totals. Nothing in this method resets them
                     ' first.
                     frmMergeWizard.Expend5200s += CType(ExpendList(i).Expended, Double)
                 End If
-                If CDbl(ExpendList(i).OCASsource) = 5600 Then
+                If CDbl(ExpendList(i).OCASFunction) = 5600 Then
                     frmMergeWizard.Expend5600 += CType(ExpendList(i).Expended, Double)
                 End If
             Next
@@ -123,7 +123,7 @@ Public Class ExpenditureParser
             frmMergeWizard.Expend5600 = frmMergeWizard.Expend5600 & "." & Cents5600
             frmMergeWizard.Expend5200s = frmMergeWizard.Expend5200s & "." & Cents5200s
         Catch ex As Exception
-            ' CDbl wraps the number-format error of a source code that is not a number.
+            ' CDbl wraps the number-format error of a function code that is not a number.
             If TypeOf ex.InnerException Is FormatException Then
                 MsgBox("There is an issue with one of the files being merged. " &
                        "We expected numbers, and possibly recieved a space or " &

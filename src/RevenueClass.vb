@@ -5,7 +5,7 @@ Public Class RevenueClass
     Public Property FiscalYear As Integer
     Public Property County As String
     Public Property District As String
-    Public Property OCASFunction As String
+    Public Property OCASSource As String
     Public Property AccountNumber As String
     Public Property EstimatedSign As String
     Public Property Estimated As Decimal

@@ -25,9 +25,9 @@ Public Class RevenueParser
                             .FiscalYear = Integer.Parse(lineOfText.Substring(0, 4))
                             .County = lineOfText.Substring(4, 2)
                             .District = lineOfText.Substring(6, 4)
-                            .OCASFunction = lineOfText.Substring(15, 4)
+                            .OCASSource = lineOfText.Substring(15, 4)
                             ' The 15-character account number spans columns 10-24, so it includes
-                            ' the four-character function code read from 15-18.
+                            ' the four-character source code read from 15-18.
                             .AccountNumber = lineOfText.Substring(10, 15)
                             .EstimatedSign = lineOfText.Substring(25, 1)
                             .Estimated = CDec(lineOfText.Substring(25, 13))
@@ -92,12 +92,12 @@ Public Class RevenueParser
         Dim Int5600HundredthDecimals As String
         Try
             For n = 0 To RevenueList.Count - 1
-                ' Function codes 5120 through 5190 inclusive go into one running total. Code 5600
+                ' Source codes 5120 through 5190 inclusive go into one running total. Code 5600
                 ' is totalled on its own.
-                If CDbl(RevenueList(n).OCASFunction) >= 5120 And CDbl(RevenueList(n).OCASFunction) <= 5190 Then
+                If CDbl(RevenueList(n).OCASSource) >= 5120 And CDbl(RevenueList(n).OCASSource) <= 5190 Then
                     frmMergeWizard.Revenue5120s = CStr(CDbl(frmMergeWizard.Revenue5120s) + CDbl(RevenueList(n).Actual))
                 End If
-                If CDbl(RevenueList(n).OCASFunction) = 5600 Then
+                If CDbl(RevenueList(n).OCASSource) = 5600 Then
                     frmMergeWizard.Revenue5600 = CStr(CDbl(frmMergeWizard.Revenue5600) + CDbl(RevenueList(n).Actual))
                 End If
             Next
