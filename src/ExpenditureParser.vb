@@ -9,13 +9,13 @@ Public Class ExpenditureParser
     Public Property ExpendFirstLines As New List(Of String)
     Public Sub GetExpenditures(ByVal mergeFileName As String)
         Dim LineOfText As String = ""
-        Dim f As New StreamReader(mergeFileName)
+        Dim FirstLineReader As New StreamReader(mergeFileName)
 
         Try
             ' Only the first line of each file is kept here. ValidateExpenditure uses these lines
             ' to spot the same file selected twice.
-            ExpendFirstLines.Add(f.ReadLine)
-            f.Close()
+            ExpendFirstLines.Add(FirstLineReader.ReadLine)
+            FirstLineReader.Close()
 
             Using sr As New StreamReader(mergeFileName)
                 While sr.Peek >= 0

@@ -1,7 +1,6 @@
 Imports System.Text
 Imports Microsoft.Win32
 Imports System.IO
-Imports System.Security.Permissions
 
 
 ''' <summary>
